@@ -191,7 +191,7 @@ Public Class Form1
         MyUtils.WriteToLog("Tile Extraction Request.")
         Dim overwritetext As String
 
-        If EnableLogToolStripMenuItem.Checked Then
+        If CheckBox_Overwrite.Checked Then
             overwritetext = "Will OVERWRITE existing tiles."
         Else
             overwritetext = "Will SKIP existing tiles."
