@@ -5,8 +5,8 @@ Imports ReDem2
 
 ''' <summary>
 ''' Answers the dialogs that ReDem opens, in order, from a background thread, as a user does under
-''' Xvfb with xdotool. A step is a window title, then optionally "|text to type" and "|file type
-''' number"; each step waits for its window, types, picks the file type and presses Return.
+''' Xvfb with xdotool. A step is a window title, then optionally "|text to type" and "|xdotool
+''' command"; each step waits for its window, types, and runs the command or presses Return.
 ''' </summary>
 Public Class Answers
     Private ReadOnly worker As Thread
@@ -42,8 +42,9 @@ Public Class Answers
     ''' <summary>Waits up to 20 seconds for a new window with this title and returns its id, or "".</summary>
     Public Shared Function WaitForWindow(ByVal title As String, ByVal seen As List(Of String)) As String
         For i As Integer = 1 To 100
-            For Each id As String In Windows("^" & title & "$")
-                If Not seen.Contains(id) Then Return id
+            ' xdotool matches names in any letter case, and "Redem" is the progress window.
+            For Each id As String In Windows("^" & title.Replace("?", ".") & "$")
+                If Not seen.Contains(id) AndAlso Xdotool("getwindowname " & id) = title Then Return id
             Next
             Thread.Sleep(200)
         Next
@@ -59,8 +60,7 @@ Public Class Answers
             Thread.Sleep(500)
             Xdotool("windowfocus " & id)
             If parts.Length > 1 Then Xdotool("type --delay 20 """ & parts(1) & """")
-            If parts.Length > 2 Then Xdotool("key Tab Home" & String.Concat(Enumerable.Repeat(" Down", CInt(parts(2)) - 1)))
-            Xdotool("key Return")
+            Xdotool(If(parts.Length > 2, parts(2), "key Return"))
             answered += 1
         Next
         ' A dialog that was not expected is closed with Escape, so that the test fails, not hangs.
@@ -122,13 +122,13 @@ Public Class ReDemUser
     End Sub
 
     ''' <summary>Start -122.0 / 49.75 and a GPX of two waypoints, chosen in the open-file dialog.</summary>
-    Public Function StartWithMarkers() As Form1
-        Dim form As Form1 = Start("Do_Log=True", "LastMarkerDirectory=" & Folder, "LastDEMDirectory=" & Folder)
+    Public Function StartWithMarkers(ParamArray settingLines() As String) As Form1
+        Dim form As Form1 = Start(settingLines.Concat({"Do_Log=True", "LastMarkerDirectory=" & Folder, "LastDEMDirectory=" & Folder}).ToArray())
         Dim gpx As String = Path.Combine(Folder, "two.gpx")
         File.WriteAllText(gpx, "<gpx><wpt lon=""-121.99"" lat=""49.76""/><wpt lon=""-121.97"" lat=""49.74""/></gpx>")
         form.TextBox_StartLon.Text = "-122.0"
         form.TextBox_StartLat.Text = "49.75"
-        Answering(AddressOf form.Button_AddMarkers.PerformClick, "Open|" & gpx & "|4")
+        Answering(AddressOf form.Button_AddMarkers.PerformClick, "Open|" & gpx & "|key Tab Home Down Down Down Return")
         Return form
     End Function
 
