@@ -130,4 +130,29 @@ Public Class JobTests
         Assert.False(MyUtils.CheckXP())
         Assert.True(form.RegisterReDemToolStripMenuItem.Enabled)
     End Sub
+
+    <Fact>
+    Public Sub HelpOpensRedemChmFromBesideTheExeInTheViewer()
+        Dim chm As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "redem.chm")
+        Dim content As String = Text.Encoding.ASCII.GetString(File.ReadAllBytes(chm))
+        Assert.StartsWith("ITSF", content)
+        Assert.Contains("/redem.html", content)
+
+        Dim form As Form1 = Start()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", "xchm")
+        form.HelpToolStripMenuItem.PerformClick()
+        Dim viewer() As String = {}
+        Try
+            For i As Integer = 1 To 100
+                viewer = Answers.Windows("ReDem Help$")
+                If viewer.Length > 0 Then Exit For
+                Threading.Thread.Sleep(200)
+            Next
+            Assert.NotEmpty(viewer)
+        Finally
+            For Each program As Process In Process.GetProcessesByName("xchm")
+                program.Kill()
+            Next
+        End Try
+    End Sub
 End Class
