@@ -99,7 +99,7 @@ Public Class ReDemUser
         File.Delete(Settings)
     End Sub
 
-    ''' <summary>Shows Form1, answering the registration message. Nothing keeps the settings file.</summary>
+    ''' <summary>Writes the settings file when lines are given, then shows Form1, answering its message.</summary>
     Public Function Start(ParamArray settingLines() As String) As Form1
         If settingLines IsNot Nothing AndAlso settingLines.Length > 0 Then File.WriteAllLines(Settings, settingLines)
         Dim answers As New Answers("ReDem")
