@@ -101,7 +101,7 @@ Public Class ReDemUser
 
     ''' <summary>Writes the settings file when lines are given, then shows Form1, answering its message.</summary>
     Public Function Start(ParamArray settingLines() As String) As Form1
-        If settingLines IsNot Nothing AndAlso settingLines.Length > 0 Then File.WriteAllLines(Settings, settingLines)
+        If settingLines.Length > 0 Then File.WriteAllLines(Settings, settingLines)
         Dim answers As New Answers("ReDem")
         Dim form As Form1 = Global.ReDem2.My.MyProject.Forms.Form1
         form.Show()
