@@ -287,12 +287,17 @@ Public Class Form1
 
     ''' <summary>
     ''' Rebuilds MarkerTiles from nothing each time, using the current start point and range. Names
-    ''' are "x,y" tile indices relative to the start point, and each tile is 1024 m on a side.
+    ''' are "x,y" tile indices relative to the start point, and each tile is 1024 m on a side. A
+    ''' start point that is not numbers is refused and the list is kept.
     ''' </summary>
     Private Sub Build_TileList()
         ''This builds TileList, a List of tiles to be rendered, based on
         ''the markers.
         ''TileList is a List of strings representing tile names.
+        If Not IsNumeric(TextBox_StartLon.Text) Or Not IsNumeric(TextBox_StartLat.Text) Then
+            MyUtils.Show_Message("The Starting Longitude and Latitude must be valid Numbers!")
+            Exit Sub
+        End If
         MarkerTiles.Clear()
         MyUtils.WriteToLog("Cleared Tile List")
         MyUtils.WriteToLog("Building Tile List.")

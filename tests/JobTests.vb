@@ -71,6 +71,11 @@ Public Class JobTests
         Assert.Equal("44", form.TextBox_TotalTiles.Text)
         Assert.Equal("-122.032097", form.TextBox_Xul_bound.Text)
         Assert.Contains("DEM smaller than suggested DEM area.", LogText())
+        ' A start point cleared after the markers loaded is asked for again; the tiles stay.
+        form.TextBox_StartLat.Text = ""
+        Answering(Sub() form.NumericUpDown_Range.Value = 3, "ReDem", "ReDem")
+        Assert.Contains("The Starting Longitude and Latitude must be valid Numbers!", LogText())
+        Assert.Equal("44", form.TextBox_TotalTiles.Text)
     End Sub
 
     <Fact>
