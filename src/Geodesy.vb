@@ -310,8 +310,8 @@ Public Class Geodesy
         datumNumber(17) = 16
         datumNumber(18) = 16
         datumNumber(19) = 6
-        datumNumber(20) = 6
-        datumNumber(21) = 5
+        datumNumber(20) = 5
+        datumNumber(21) = 6
         datumNumber(EllipseChoices) = 16
         datumNumber(23) = 16
         datumNumber(24) = 16

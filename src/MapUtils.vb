@@ -242,7 +242,7 @@ Module MapUtils
         If Math.Abs(A) <> 1 Then
             ArcSin = Math.Atan(A / Math.Sqrt(-A * A + 1))
         Else
-            ArcSin = IIf(A = 1, Math.Atan(1) * 2.0#, Math.Atan(1) * 6.0#)
+            ArcSin = IIf(A = 1, Math.Atan(1) * 2.0#, Math.Atan(1) * -2.0#)
         End If
     End Function
 
@@ -290,7 +290,7 @@ Module MapUtils
             lonout = 9999
         Else
             latout = -latin
-            lonout = Modulus(lonin + 180, 180)
+            lonout = Modulus(lonin, 360) - 180
             Antipod = WICNOERROR
 
         End If
@@ -644,7 +644,7 @@ Module MapUtils
         ' Compute Convergence
         '
         G1 = sinPhi
-        G2 = sinPhi * coslat2 / 3 * (1 + 3 * m + 2 * m2 * coslat4)
+        G2 = sinPhi * coslat2 / 3 * (1 + 3 * m * coslat2 + 2 * m2 * coslat4)
         G3 = 2 - tan2 + 15 * m * coslat2 + 35 * m2 * coslat4 - 15 * tan2 * m * coslat2 + 33 * m3 * coslat6 - 50 * tan2 * m2 * coslat4 + 11 * m4 * coslat8 - 60 * tan2 * m3 * coslat6
         G3 = sinPhi * coslat4 / 15 * G3
         G4 = sinPhi * coslat6 / 315 * (7 - 26 * tan2 + 2 * Square(tan2))
@@ -1187,7 +1187,6 @@ Module MapUtils
         x1 = 60.0# * (x1 - fix_x)
         fix_s = Fix(x1)
         ss = 60.0# * (x1 - fix_s)
-        fix_s = x1
         ss = Math.Round(ss, n)
         If ss >= 60.0# Then
             ss = 0.0#
@@ -1224,7 +1223,7 @@ Module MapUtils
             fd = LeftDecStr(fix_x)
             fm = LeftDecStr(fix_s + (ss / 60.0#))
             fm = fm & "." & StrDup(n, "#")
-            Z = Z & Format(fix_x, fd) & sep(m) & " " & Format(fix_s, fm) & sep1(m)
+            Z = Z & Format(fix_x, fd) & sep(m) & " " & Format(fix_s + (ss / 60.0#), fm) & sep1(m)
 
         Case 3
 
@@ -1305,7 +1304,7 @@ Module MapUtils
                         ss.Degrees = Val(token)
                         ' Only the degrees field carries the sign; Math.Abs drops any minus on
                         ' minutes or seconds.
-                        If ss.Degrees < 0 Then
+                        If ss.Degrees < 0 Or Left$(token, 1) = "-" Then
                             ss.Degrees = Math.Abs(ss.Degrees)
                             ss.Sign = -1
                         End If

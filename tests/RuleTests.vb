@@ -55,6 +55,23 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub AngleHelpersKeepSignsHemispheresAndDatumEllipsoids()
+        ' Cape Canaveral is on Clarke 1866, Carthage on Clarke 1880.
+        Assert.Equal("Clark 1866 - NAD27", MapUtils.Geo.ename(MapUtils.Geo.dNumber(20)))
+        Assert.Equal("Clarke 1880", MapUtils.Geo.ename(MapUtils.Geo.dNumber(21)))
+        Dim lat, lon As Double
+        MapUtils.Antipod(45, 10, lat, lon)
+        Assert.Equal(-170.0, lon)
+        Assert.True(MapUtils.IsAntipodal(45, -45, 10, -170))
+        ' 12.5125 degrees is 12 degrees 30 minutes 45 seconds.
+        Assert.Equal("+12.51" & Chr(176), MapUtils.FmtDMS1(12.5125, 2, 1, 1))
+        Assert.Equal("+12" & Chr(176) & " 30' 45" & Chr(34), MapUtils.FmtDMS1(12.5125, 2, 1, 3))
+        Dim degrees As Double
+        MapUtils.ParseLatLong(degrees, "-0:30")
+        Assert.Equal(-0.5, degrees)
+    End Sub
+
+    <Fact>
     Public Sub RouteStartMustBeNumbersWithinRange()
         Dim form As Form1 = Start("Do_Log=True")
         For Each start As String() In {New String() {"west", "49.75", "must be valid Numbers!"},
