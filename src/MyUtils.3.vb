@@ -8,8 +8,8 @@ Partial Module MyUtils
         Dim elev_string As String = ""
         Dim index As Integer
 
-        index = InStr(elev_string, ".", CompareMethod.Binary)
         elev_string = Convert.ToString(elevation)
+        index = InStr(elev_string, ".", CompareMethod.Binary)
         ' char_to_change contains the character that needs to be replaced.
         Dim char_to_change As String = elev_string.Substring((index) + 3, 1)
 
@@ -26,7 +26,7 @@ Partial Module MyUtils
         temp_elev = Math.Floor(elev)
 
         If x Mod 2 = y Mod 2 Then
-            If temp_elev Mod 2 = 1 Then
+            If temp_elev Mod 2 <> 0 Then
                 elev += 1
             End If
         Else

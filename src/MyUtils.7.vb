@@ -46,6 +46,8 @@ Partial Module MyUtils
           And Not Form1.CheckBox_Overwrite.Checked Then
 
             WriteToLog("Skipped Tile " & Convert.ToString(TileX) & "," & Convert.ToString(TileY))
+            bin_reader.Close()
+            bin_file.Close()
             ExtractTile = 0
             Exit Function
         End If

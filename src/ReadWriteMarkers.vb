@@ -93,6 +93,8 @@ Module ReadWriteMarkers
         Catch ex As Exception
             MyUtils.Show_Message("Failed to open/read'" + thefilename + "'")
             MsgBox(ex.ToString())
+        Finally
+            If marker IsNot Nothing Then marker.Close()
         End Try
 
     End Sub
