@@ -312,7 +312,7 @@ Public Class Form1
         utm_pt1.Longitude = TextBox_StartLon.Text
         utm_pt1.Latitude = TextBox_StartLat.Text
         ''Set the Geoid for the constants and for the Lat/Lon to UTM conversion
-        utm_pt1.geoid = 22
+        utm_pt1.geoid = MapUtils.WICWGS84
         MyUtils.WriteToLog("Start Lon = " & TextBox_StartLon.Text)
         MyUtils.WriteToLog("Start Lat = " & TextBox_StartLat.Text)
         result = MapUtils.LL2UTM(utm_pt1)
@@ -367,7 +367,7 @@ Public Class Form1
         ''paddedmarkers based on the markers and the padding, BoundaryPadding
         ''Left longitude first
         Dim paddedutmstruct As New MapUtils.UTMStruct
-        paddedutmstruct.geoid = 22
+        paddedutmstruct.geoid = MapUtils.WICWGS84
         paddedutmstruct.Longitude = mymarkers.xMin
         paddedutmstruct.Latitude = mymarkers.yMax
         MapUtils.LL2UTM(paddedutmstruct)

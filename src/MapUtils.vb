@@ -345,9 +345,9 @@ Module MapUtils
             angle = angle - 360
         Loop
         If angle <= 180 Then
-            angle = angle + 200 - 20
+            angle = angle + 180
         Else
-            angle = angle + 20 - 200
+            angle = angle - 180
         End If
         Reciprocal = angle
     End Function
@@ -459,7 +459,7 @@ Module MapUtils
     ''' Accepts geoid numbers 1 to 22 only. flat receives the reciprocal of Geo.eflat.
     ''' </summary>
     Public Function GetFlattening(ByVal geoid As Integer, ByRef flat As Double) As Integer
-        If (geoid < 1 Or geoid > 22) Then
+        If (geoid < 1 Or geoid > WICNCHOICES) Then
             Return WICBADGEOID
         End If
         flat = 1.0# / Geo.eflat(geoid)
@@ -569,10 +569,9 @@ Module MapUtils
         Dim Zone As ZoneStruct
         Dim es As EllipseStruct
         Dim latDegrees, longDegrees As Double
-        Dim result, Otto As Integer
+        Dim result As Integer
 
-        Otto = utm.geoid
-        result = GetEllipseStuff(es, Otto)
+        result = GetEllipseStuff(es, utm.geoid)
         If result = WICBADGEOID Then
             LL2UTM = WICBADGEOID
             Exit Function
@@ -741,10 +740,9 @@ Module MapUtils
         Dim front, x1b, x2b, x3b, x4b As Double
         Dim newlat, newlong As Double
         Dim es As EllipseStruct
-        Dim result, Otto As Integer
+        Dim result As Integer
 
-        Otto = utm.geoid
-        result = GetEllipseStuff(es, Otto)
+        result = GetEllipseStuff(es, utm.geoid)
         If result = WICBADGEOID Then
             UTM2LL = WICBADGEOID
             Exit Function
@@ -1101,9 +1099,9 @@ Module MapUtils
         Dim format_s As String
         Dim x1 As Double
 
-        sep(1) = Chr(176)
+        sep(1) = Chr(WICDEGSIGN)
         sep1(1) = "'"
-        sep2(1) = Chr(34)
+        sep2(1) = Chr(WICSECSIGN)
 
         sep(2) = "h"
         sep1(2) = "m"
@@ -1171,9 +1169,9 @@ Module MapUtils
         Dim x1 As Double
         Dim Z As String
 
-        sep(1) = Chr(176)
+        sep(1) = Chr(WICDEGSIGN)
         sep1(1) = "'"
-        sep2(1) = Chr(34)
+        sep2(1) = Chr(WICSECSIGN)
 
         sep(2) = "h"
         sep1(2) = "m"
@@ -1306,7 +1304,7 @@ Module MapUtils
                         ' minutes or seconds.
                         If ss.Degrees < 0 Or Left$(token, 1) = "-" Then
                             ss.Degrees = Math.Abs(ss.Degrees)
-                            ss.Sign = -1
+                            ss.Sign = WICNEGSIGN
                         End If
                     Case 2
                         ss.Minutes = Math.Abs(Val(token))

@@ -35,7 +35,7 @@ Partial Module MyUtils
 
         bin_file = New FileStream(source_dem.file_path + ".bil", FileMode.Open, FileAccess.Read)
         bin_reader = New BinaryReader(bin_file)
-        a_utm.geoid = 22
+        a_utm.geoid = MapUtils.WICWGS84
 
         ' True only for a valid key. Otherwise rows 0 to 62 are written flat below.
         fail = CheckXP()
@@ -95,7 +95,7 @@ Partial Module MyUtils
                                                        bin_file, bin_reader, source_dem)
                     End If
 
-                    elev_string = elev_string & ConvertSingleToLittleEndianHexString(CSng(elev))
+                    elev_string = elev_string & ConvertSingleToLittleEndianHexString(elev)
                     count = count + 1
                     ' Eight values go on each line, with a space after every second one. 16384
                     ' samples divide evenly by eight, so the final group always flushes at row
@@ -107,7 +107,7 @@ Partial Module MyUtils
                         Case 8
                             ' No line break after the last group, so the closing blob tag follows
                             ' the data directly.
-                            If col = 127 And row = 127 Then
+                            If col = max_col And row = max_row Then
                             Else
                                 elev_string = elev_string & vbLf
                             End If

@@ -113,9 +113,9 @@ Module RALRIVELUtilities
         ' 0 gives two degree digits and 1 gives three. Any other value returns UTLBADARG and
         ' leaves FString unchanged.
         Select Case latorlong
-            Case 0
+            Case MapUtils.WICLATITUDE
                 fsstring = "##"
-            Case 1
+            Case MapUtils.WICLONGITUDE
                 fsstring = "###"
             Case Else
                 BuildMEString = UTLBADARG
@@ -126,15 +126,15 @@ Module RALRIVELUtilities
         ' outside the three values leaves only the degree digits.
         Select Case llenum
             Case LLFormatEmum.DmsSTRING
-                fsstring = fsstring + "\" + Chr(176) + " ##\' ##" + minsecstr + "\"" >?"
+                fsstring = fsstring + "\" + Chr(MapUtils.WICDEGSIGN) + " ##\' ##" + minsecstr + "\"" >?"
             Case LLFormatEmum.DmSTRING
-                fsstring = fsstring + "\" + Chr(176) + " ##" + minsecstr + "\' >?"
+                fsstring = fsstring + "\" + Chr(MapUtils.WICDEGSIGN) + " ##" + minsecstr + "\' >?"
             Case LLFormatEmum.DSTRING
-                fsstring = fsstring + minsecstr + "\" + Chr(176) + " >?"
+                fsstring = fsstring + minsecstr + "\" + Chr(MapUtils.WICDEGSIGN) + " >?"
         End Select
 
         FString = fsstring
-        BuildMEString = 513
+        BuildMEString = MapUtils.WICNOERROR
 
     End Function
 
@@ -151,12 +151,12 @@ Module RALRIVELUtilities
         Dim strns As String
         Dim dms As MapUtils.DMSStruct
 
-        delim = Chr(176) + "'" + Chr(34)
+        delim = Chr(MapUtils.WICDEGSIGN) + Chr(MapUtils.WICMINSIGN) + Chr(MapUtils.WICSECSIGN)
 
         dms.Degrees = 0
         dms.Minutes = 0
         dms.Seconds = 0
-        dms.Sign = 1
+        dms.Sign = MapUtils.WICPOSSIGN
 
         d = 0
 
@@ -173,7 +173,7 @@ Module RALRIVELUtilities
                 ' case-sensitive. S and W set Sign to -1.
                 If strns = "N" Or strns = "S" Or strns = "E" Or strns = "W" Then
                     If strns = "S" Or strns = "W" Then
-                        dms.Sign = -1
+                        dms.Sign = MapUtils.WICNEGSIGN
                     End If
                 Else
                     ParseMELatLong = UTLBADHEMI
@@ -189,7 +189,7 @@ Module RALRIVELUtilities
                 strns = LTrim(RTrim(p(2)))
                 If strns = "N" Or strns = "S" Or strns = "E" Or strns = "W" Then
                     If strns = "S" Or strns = "W" Then
-                        dms.Sign = -1
+                        dms.Sign = MapUtils.WICNEGSIGN
                     End If
                 Else
                     ParseMELatLong = UTLBADHEMI
@@ -205,7 +205,7 @@ Module RALRIVELUtilities
                 strns = LTrim(RTrim(p(3)))
                 If strns = "N" Or strns = "S" Or strns = "E" Or strns = "W" Then
                     If strns = "S" Or strns = "W" Then
-                        dms.Sign = -1
+                        dms.Sign = MapUtils.WICNEGSIGN
                     End If
                 Else
                     ParseMELatLong = UTLBADHEMI
@@ -217,11 +217,11 @@ Module RALRIVELUtilities
 
         ' Example: "12° 30' N" as DmSTRING gives Degrees 12, Minutes 30 and Sign 1, which pass
         ' this check.
-        If dms.Minutes > 59.99999 Or dms.Seconds > 59.99999 Then
-            ParseMELatLong = 529
+        If dms.Minutes > MapUtils.WICMAXMINS Or dms.Seconds > MapUtils.WICMAXSECS Then
+            ParseMELatLong = MapUtils.WICBADMINSEC
         Else
             d = MapUtils.DMStoD(dms)
-            ParseMELatLong = 513
+            ParseMELatLong = MapUtils.WICNOERROR
         End If
 
     End Function
