@@ -30,8 +30,7 @@ Partial Module MyUtils
     End Function
 
     Public Function GUID() As String
-        Dim guid_string As String = System.Guid.NewGuid().ToString()
-        GUID = guid_string
+        GUID = System.Guid.NewGuid().ToString()
     End Function
 
     ''' <summary>

@@ -9,7 +9,6 @@ Partial Module MyUtils
     ''' (3, -12) gives "+000003-000012", and zero takes "+".
     ''' </summary>
     Function Tile_Filename(ByVal tile_x As Short, ByVal tile_y As Short) As Object
-        Dim temp_a As String
         Dim tile_x_string As String
 
         ' Str$ puts a leading space before non-negative numbers, hence Trim$.
@@ -38,8 +37,7 @@ Partial Module MyUtils
             tile_y_string = "-" & tile_y_string
         End If
 
-        temp_a = tile_x_string & tile_y_string
-        Tile_Filename = temp_a
+        Tile_Filename = tile_x_string & tile_y_string
 
     End Function
 End Module

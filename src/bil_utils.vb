@@ -40,8 +40,8 @@ Module Bil_Utils
         Dim hfline As String
         Dim hfparts() As String
         Dim dr As DialogResult
-        Dim hdrP As IO.StreamReader
-        Dim bwlp As IO.StreamReader
+        Dim hdr_reader As IO.StreamReader
+        Dim blw_reader As IO.StreamReader
         Dim myLine As String
         Dim line_number As Short
         Dim this_dir As IO.DirectoryInfo
@@ -62,10 +62,10 @@ Module Bil_Utils
         hfile_path = Microsoft.VisualBasic.Left(fn, i_ext - 1)
         the_dem.file_path = hfile_path
         Try
-            hdrP = New IO.StreamReader(hfile_path & ".hdr")
+            hdr_reader = New IO.StreamReader(hfile_path & ".hdr")
 
             Do
-                hfline = TrimAll(hdrP.ReadLine, " ", Chr(0))
+                hfline = TrimAll(hdr_reader.ReadLine, " ", Chr(0))
                 ' A keyword with no value after a space makes hfparts(1) throw, so the Catch marks
                 ' the file invalid. Unknown keywords are ignored.
                 hfparts = Split(hfline, " ")
@@ -96,7 +96,7 @@ Module Bil_Utils
                     Case "BANDGAPBYTES"
                         the_dem.BandGapBytes = CInt(hfparts(1))
                 End Select
-            Loop Until hdrP.Peek = -1
+            Loop Until hdr_reader.Peek = -1
 
             ' A header without BYTEORDER leaves ByteOrder as Nothing, which also fails this test.
             If the_dem.ByteOrder <> "I" Then Show_Message("Byte Order not Intel Format.") : the_dem.valid = False
@@ -105,17 +105,17 @@ Module Bil_Utils
             Show_Message("HDR file not found or incorrect format.")
             the_dem.valid = False
         Finally
-            If hdrP IsNot Nothing Then hdrP.Close()
+            If hdr_reader IsNot Nothing Then hdr_reader.Close()
         End Try
 
-        ' read header info
+        ' read world file info
         line_number = 0
         Try
             ' This is read even when the header failed. valid stays False either way, so the
             ' corners below are only set when both files loaded.
-            bwlp = New IO.StreamReader(hfile_path & ".blw")
+            blw_reader = New IO.StreamReader(hfile_path & ".blw")
             Do
-                myLine = TrimAll(bwlp.ReadLine, " ", Chr(0))
+                myLine = TrimAll(blw_reader.ReadLine, " ", Chr(0))
                 line_number += 1
                 Select Case line_number
                     Case Is = 1
@@ -127,12 +127,12 @@ Module Bil_Utils
                     Case Is = 6
                         the_dem.ul_latitude = CDbl(myLine)
                 End Select
-            Loop Until bwlp.Peek = -1
+            Loop Until blw_reader.Peek = -1
         Catch
             Show_Message("BLW file not found or incorrect format.")
             the_dem.valid = False
         Finally
-            If bwlp IsNot Nothing Then bwlp.Close()
+            If blw_reader IsNot Nothing Then blw_reader.Close()
         End Try
 
         ' get dem spatial info
@@ -214,11 +214,11 @@ Module Bil_Utils
         ' sample 0.
         Select Case source_dem.NBytes
             Case 1
-                ll_elev = CType(br.ReadByte, System.Single)
+                ll_elev = br.ReadByte
             Case 2
-                ll_elev = CType(br.ReadInt16, System.Single)
+                ll_elev = br.ReadInt16
             Case 4
-                ll_elev = CType(br.ReadInt32, System.Single)
+                ll_elev = br.ReadInt32
         End Select
 
         ' get lower right value (need to consider nodata value 9/30/2008)
@@ -226,11 +226,11 @@ Module Bil_Utils
         in_fs.Seek(iseek, System.IO.SeekOrigin.Begin)
         Select Case source_dem.NBytes
             Case 1
-                lr_elev = CType(br.ReadByte, System.Single)
+                lr_elev = br.ReadByte
             Case 2
-                lr_elev = CType(br.ReadInt16, System.Single)
+                lr_elev = br.ReadInt16
             Case 4
-                lr_elev = CType(br.ReadInt32, System.Single)
+                lr_elev = br.ReadInt32
         End Select
 
         ' get upper left value (need to consider nodata value 9/30/2008)
@@ -238,11 +238,11 @@ Module Bil_Utils
         in_fs.Seek(iseek, System.IO.SeekOrigin.Begin)
         Select Case source_dem.NBytes
             Case 1
-                ul_elev = CType(br.ReadByte, System.Single)
+                ul_elev = br.ReadByte
             Case 2
-                ul_elev = CType(br.ReadInt16, System.Single)
+                ul_elev = br.ReadInt16
             Case 4
-                ul_elev = CType(br.ReadInt32, System.Single)
+                ul_elev = br.ReadInt32
         End Select
 
         ' get upper right value (need to consider nodata value 9/30/2008)
@@ -250,11 +250,11 @@ Module Bil_Utils
         in_fs.Seek(iseek, System.IO.SeekOrigin.Begin)
         Select Case source_dem.NBytes
             Case 1
-                ur_elev = CType(br.ReadByte, System.Single)
+                ur_elev = br.ReadByte
             Case 2
-                ur_elev = CType(br.ReadInt16, System.Single)
+                ur_elev = br.ReadInt16
             Case 4
-                ur_elev = CType(br.ReadInt32, System.Single)
+                ur_elev = br.ReadInt32
         End Select
         ' latDiff and longDiff are the fractions toward row+1 and col+1, so 0.5 and 0.5 weight all
         ' four samples equally.
