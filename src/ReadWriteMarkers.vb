@@ -13,7 +13,7 @@ Module ReadWriteMarkers
     Public Sub ReadGPXMarkers(ByVal thefilename As String, ByRef thelist As List(Of String))
         Dim latstr As String
         Dim lonstr As String
-        Dim nylonNode As XmlNode
+        Dim gpxNode As XmlNode
         Dim nNodeList As XmlNodeList
         Dim doc As XmlDocument
         Dim name As String
@@ -24,30 +24,30 @@ Module ReadWriteMarkers
             doc = New XmlDocument
             doc.Load(thefilename)
             nNodeList = doc.GetElementsByTagName("wpt")
-            For Each nylonNode In nNodeList
-                lonstr = nylonNode.Attributes.GetNamedItem("lon").Value
-                latstr = nylonNode.Attributes.GetNamedItem("lat").Value
+            For Each gpxNode In nNodeList
+                lonstr = gpxNode.Attributes.GetNamedItem("lon").Value
+                latstr = gpxNode.Attributes.GetNamedItem("lat").Value
                 name = ""
                 ' Only direct children are searched. If there are several name elements the last
                 ' one wins, and a waypoint without one gets an empty name.
-                For count = 0 To nylonNode.ChildNodes().Count - 1
-                    If nylonNode.ChildNodes(count).Name = "name" Then
-                        name = nylonNode.ChildNodes(count).InnerText
+                For count = 0 To gpxNode.ChildNodes().Count - 1
+                    If gpxNode.ChildNodes(count).Name = "name" Then
+                        name = gpxNode.ChildNodes(count).InnerText
                     End If
                 Next
                 thelist.Add(lonstr + "," + latstr + "," + name)
             Next
             nNodeList = doc.GetElementsByTagName("rte")
-            For Each nylonNode In nNodeList
+            For Each gpxNode In nNodeList
                 rtename = ""
                 ' Children are walked in document order, so a route point gets the route name only
                 ' if the name element comes before it.
-                For rte = 0 To nylonNode.ChildNodes.Count - 1
-                    If nylonNode.ChildNodes(rte).Name = "name" Then
-                        rtename = nylonNode.ChildNodes(rte).InnerText
-                    ElseIf nylonNode.ChildNodes(rte).Name = "rtept" Then
-                        lonstr = nylonNode.ChildNodes(rte).Attributes.GetNamedItem("lon").Value
-                        latstr = nylonNode.ChildNodes(rte).Attributes.GetNamedItem("lat").Value
+                For rte = 0 To gpxNode.ChildNodes.Count - 1
+                    If gpxNode.ChildNodes(rte).Name = "name" Then
+                        rtename = gpxNode.ChildNodes(rte).InnerText
+                    ElseIf gpxNode.ChildNodes(rte).Name = "rtept" Then
+                        lonstr = gpxNode.ChildNodes(rte).Attributes.GetNamedItem("lon").Value
+                        latstr = gpxNode.ChildNodes(rte).Attributes.GetNamedItem("lat").Value
                         thelist.Add(lonstr + "," + latstr + "," + rtename)
                     End If
                 Next
@@ -117,7 +117,7 @@ Module ReadWriteMarkers
         Dim MarkerArray() As String
         Dim MarkerStr As String = ""
 
-        utmz.geoid = 22 '22 is WGS84 I hope
+        utmz.geoid = MapUtils.WICWGS84
         ' Every point is converted as northern hemisphere.
         utmz.ZoneLetter = "N"
         rawdata = rawdata.Trim
@@ -202,7 +202,7 @@ Module ReadWriteMarkers
         Dim namestr As String = ""
         Dim MSTSpos As Integer
         Dim fstring As String
-        Dim thechar As Integer
+        Dim delimpos As Integer
 
         'Now get the x,y postion in terms of tile,x,z
         'Process line which is in one piece
@@ -222,9 +222,9 @@ Module ReadWriteMarkers
             rawdata = LTrim(Mid(rawdata, MSTSpos + 1))
             fstring = " "
             MSTSpos = 1
-            thechar = InStr(MSTSpos, rawdata, fstring)
-            lonstr = Trim(Mid(rawdata, MSTSpos, thechar - MSTSpos))
-            rawdata = LTrim(Mid(rawdata, thechar + 1))
+            delimpos = InStr(MSTSpos, rawdata, fstring)
+            lonstr = Trim(Mid(rawdata, MSTSpos, delimpos - MSTSpos))
+            rawdata = LTrim(Mid(rawdata, delimpos + 1))
             ' When a double quote remains, the field runs up to that quote instead of the next
             ' space.
             If InStr(rawdata, Chr(34)) > 0 Then
@@ -233,17 +233,17 @@ Module ReadWriteMarkers
                 fstring = " "
             End If
             MSTSpos = 1
-            thechar = InStr(MSTSpos, rawdata, fstring)
-            latstr = Trim(Mid(rawdata, MSTSpos, thechar - MSTSpos))
-            rawdata = LTrim(Mid(rawdata, thechar + 1))
+            delimpos = InStr(MSTSpos, rawdata, fstring)
+            latstr = Trim(Mid(rawdata, MSTSpos, delimpos - MSTSpos))
+            rawdata = LTrim(Mid(rawdata, delimpos + 1))
             If InStr(rawdata, Chr(34)) > 0 Then
                 fstring = Chr(34)
             Else
                 fstring = " "
             End If
             MSTSpos = 1
-            thechar = InStr(MSTSpos, rawdata, fstring)
-            namestr = Trim(Mid(rawdata, MSTSpos, thechar - MSTSpos))
+            delimpos = InStr(MSTSpos, rawdata, fstring)
+            namestr = Trim(Mid(rawdata, MSTSpos, delimpos - MSTSpos))
             ' For the example line, the text after "(" is "13649 8748 -48 108 )", which gives
             ' "13649,8748,-48".
             MarkerList.Add(lonstr + "," + latstr + "," + namestr)
@@ -257,7 +257,7 @@ Module ReadWriteMarkers
     ''' "1.5,2.5" becomes "1.5,2.5,0". The file is appended to for every line, so existing content
     ''' is kept and an empty list leaves the file untouched.
     ''' </summary>
-    Public Sub WriteCVSMarkers(ByVal thefilename As String, ByRef thelist As List(Of String), ByVal addcount As Boolean)
+    Public Sub WriteCSVMarkers(ByVal thefilename As String, ByRef thelist As List(Of String), ByVal addcount As Boolean)
         Dim counter As Integer = 0
         Dim mystring As String
         For Each mystring In thelist
